@@ -89,10 +89,10 @@ Public Class Settings
                 MsgBox("Already monitoring directory: " & Environment.NewLine & folderPath, informationStyle, "Already monitoring")
             Else
                 For Each directory As String In directoryList.Items
-                    ' The trailing backslash stops sibling prefixes matching. For example,
+                    ' The trailing separator stops sibling prefixes matching. For example,
                     ' "C:\Foo\" is not a prefix of "C:\Foobar", but "C:\" is a prefix of
                     ' "C:\Users".
-                    If folderPath.StartsWith(directory.TrimEnd("\"c) & "\") Then
+                    If folderPath.StartsWith(directory.TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar) Then
                         MsgBox("Already monitoring higher-level directory: " & Environment.NewLine & directory, informationStyle, "Already monitoring")
                         Exit Sub
                     End If
