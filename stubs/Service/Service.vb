@@ -44,6 +44,7 @@ Module Service
                         answer = New JObject
                     End If
             End Select
+            If answer Is Nothing Then Console.WriteLine("Refused: " & context.Request.Url.AbsolutePath)
             context.Response.StatusCode = If(answer Is Nothing, 401, 200)
             Dim bytes = Text.Encoding.UTF8.GetBytes(If(answer, New JObject).ToString())
             context.Response.OutputStream.Write(bytes, 0, bytes.Length)
