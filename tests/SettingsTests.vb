@@ -115,7 +115,7 @@ Public Class SettingsTests
             Assert.Equal({"Login failure"}, Answer(click, "OK"))
             Assert.Equal("Unauthorised", form.statusText.Text)
             Answer(click, "OK")
-            form.codeText.Text = Printed("Subject:").Split(" "c).Last()
+            form.codeText.Text = SentCode()
             Assert.Equal({"Login success"}, Answer(click, "Yes"))
             Assert.Equal("Logged In", form.statusText.Text)
             Assert.True(form.AutoStartCheckBox.Checked)
@@ -134,7 +134,7 @@ Public Class SettingsTests
             form.Show()
             form.emailText.Text = KnownEmail
             Answer(AddressOf form.loginLogoutButton.PerformClick, "OK")
-            mail.Text = "dorvatra Timer :: Validation :: " & Printed("Subject:").Split(" "c).Last()
+            mail.Text = "dorvatra Timer :: Validation :: " & SentCode()
             mail.Show()
             ' Under Xvfb no window manager gives the window the focus.
             Process.Start("xdotool", "windowfocus " & mail.Handle.ToString()).WaitForExit()
