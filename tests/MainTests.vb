@@ -11,6 +11,9 @@ Public Class MainTests
 
             main.monitoringButton.PerformClick()
             Assert.Equal("Monitoring stopped", main.monitoringText.Text)
+            ' The first write's other reports (Changed may follow Created) are let through first.
+            Threading.Thread.Sleep(1000)
+            Forget()
             File.WriteAllText(Path.Combine(watched, "stopped.txt"), "x")
             Assert.Null(Printed("", 2))
         End Using
