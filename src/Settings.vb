@@ -54,7 +54,7 @@ Public Class Settings
         startWithWindows()
 
         ' Finally configure autostart depending on if authenticated (and if it should)
-        If (My.Settings.AutoStartMonitoring) Then
+        If (My.Settings.AutoStartMonitoring) AndAlso authenticated Then
             AutoStartCheckBox.Checked = True
         Else
             AutoStartCheckBox.Checked = False
@@ -169,7 +169,7 @@ Public Class Settings
                     codeText.Select()
                     loginLogoutButton.Text = "Validate code"
                     ' Timer1 has no Interval set, so it polls at the Windows Forms default of 100
-                    ' ms until a code appears or validation starts.
+                    ' ms until a code appears, validation starts or the email changes.
                     Timer1.Enabled = True
                 Else
                     ' Email is not registered on dorvatra Time
@@ -261,6 +261,7 @@ Public Class Settings
         Dim appPath = Application.ExecutablePath
         Dim regKey = Registry.CurrentUser.OpenSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Run", False)
         Dim value = regKey.GetValue(keyName)
+        regKey.Close()
         ' A missing value is Nothing, which compares equal to "" and gives False. A value pointing
         ' at another executable path also gives False.
         If value = """" & appPath & """" Then
@@ -295,6 +296,7 @@ Public Class Settings
 
     Private Sub emailText_TextChanged(sender As Object, e As EventArgs) Handles emailText.TextChanged
         ' The email has changed so reset ability to get/enter code
+        Timer1.Enabled = False
         codeText.ReadOnly = True
         codeText.Text = ""
         loginLogoutButton.Text = "Get code"

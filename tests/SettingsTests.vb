@@ -42,8 +42,7 @@ Public Class SettingsTests
             Assert.Equal({"/tmp"}, form.directoryList.Items.Cast(Of String)())
             Assert.Equal("Unauthorised", form.statusText.Text)
             Assert.False(form.StartWithWindowsCheckBox.Checked)
-            Assert.True(form.AutoStartCheckBox.Checked)
-            Assert.False(form.AutoStartCheckBox.Enabled)
+            Assert.False(form.AutoStartCheckBox.Checked Or form.AutoStartCheckBox.Enabled)
         End Using
     End Sub
 
